@@ -61,7 +61,7 @@ Public MustInherit Class Command_About
         ' here restores it.
         System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(LngId)
       
-        Dim OnlineSql As New AttributeAnalysis.SelteRen.SelteRen_SqlConnexion("SelteRen_License", "license-db.example", "YOUR_DB_USER", "YOUR_DB_PASSWORD")
+        Dim OnlineSql As New Global.AttributeAnalysis.SelteRen.SelteRen_SqlConnexion("SelteRen_License", "license-db.example", "YOUR_DB_USER", "YOUR_DB_PASSWORD")
         'About message
         Dim Msg as String = AboutTemplate.GetAboutMessage(PluginCommercialName, SelteRen_License.LookForUpdates(OnlineSql, PluginCommercialName, PlugIn.Id), PluginLicenseStatus, PluginChangelogName)
 

@@ -59,7 +59,7 @@ Public Class SelteRen_SqlConnexion
     ''' <summary>
     ''' Read a string value from the database
     ''' </summary>
-    Public Function ReadDataBase(query As String, ColumnName As String, ByRef ErrorMessage As String, Optional SqlTimeout As Integer = 3000) As List(Of String)
+    Public Function ReadDataBase(query As String, ColumnName As String, ByRef ErrorMessage As String, Optional SqlTimeout As Integer = 3000, Optional Parameters As Dictionary(Of String, Object) = Nothing) As List(Of String)
         Dim listResult As List(Of String) = New List(Of String)()
 
         Try
@@ -69,6 +69,7 @@ Public Class SelteRen_SqlConnexion
             ' The other methods keep the provider default, and the connection string's 20-second
             ' limit applies only to opening.
             command.CommandTimeout = SqlTimeout
+            AddParameters(command, Parameters)
             connexion.Open()
             Dim reader As MySqlDataReader = command.ExecuteReader()
 
@@ -145,10 +146,11 @@ Public Class SelteRen_SqlConnexion
     ''' <summary>
     ''' Write an SQL Query
     ''' </summary>
-    Public Function WriteDataBase(query As String, Silent As Boolean) As Integer
+    Public Function WriteDataBase(query As String, Silent As Boolean, Optional Parameters As Dictionary(Of String, Object) = Nothing) As Integer
         Try
             Dim connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
             Dim command As MySqlCommand = New MySqlCommand(query, connexion)
+            AddParameters(command, Parameters)
             connexion.Open()
             ' Returns the number of affected rows.
             Dim result As Integer = command.ExecuteNonQuery()
@@ -164,5 +166,15 @@ Public Class SelteRen_SqlConnexion
         ' Failure also returns 0, the same value as a statement that changed no rows.
         Return 0
     End Function
+
+    ''' <summary>
+    ''' Binds the values of the query's @names, so that no value is written into the SQL text.
+    ''' </summary>
+    Private Sub AddParameters(command As MySqlCommand, Parameters As Dictionary(Of String, Object))
+        If Parameters Is Nothing Then Return
+        For Each Parameter As KeyValuePair(Of String, Object) In Parameters
+            command.Parameters.AddWithValue(Parameter.Key, Parameter.Value)
+        Next
+    End Sub
 End Class
 End Namespace

@@ -59,7 +59,9 @@ Public MustInherit Class Selteren_PluginAbstractClass
         If SelteRen_License.SelteRenLicenseIsValid(connexion,
                                                ProductKey, ProductCommercialName, Me.Id, ActivationEmail, Logo, resp,
                                                Protected_LastValidActivation, OfflineLicenseHash) = False Then
-            ' Failing validation stops the load before the subclass hook and command aliases run.
+            ' Failing validation stops the load before the subclass hook and command aliases run;
+            ' the host reports why.
+            errorMessage = resp
             Return Rhino.PlugIns.LoadReturnCode.ErrorNoDialog
         Else
             If String.IsNullOrEmpty(resp) = False Then RhinoApp.WriteLine(resp)
