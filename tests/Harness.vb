@@ -26,6 +26,19 @@ Module Harness
         Return output.ToString()
     End Function
 
+    ''' <summary>Runs a command by name as the host does, and returns what it printed.</summary>
+    Public Function Run(doc As RhinoDoc, name As String) As String
+        Dim output As New StringWriter()
+        Dim oldOut = Console.Out
+        Console.SetOut(output)
+        Try
+            Rhino.PlugIns.PlugInHost.RunCommand(name, doc, Rhino.Commands.RunMode.Scripted)
+        Finally
+            Console.SetOut(oldOut)
+        End Try
+        Return output.ToString()
+    End Function
+
     Public Function Add(doc As RhinoDoc, geometry As GeometryBase, ParamArray userText As String()) As RhinoObject
         Dim attributes As New ObjectAttributes()
         For i = 0 To userText.Length - 1 Step 2

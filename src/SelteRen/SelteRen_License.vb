@@ -28,7 +28,7 @@ Public Module SelteRen_License
         Try
             Dim SqlError As String = ""
             WaitingForm.DisplayStepName = "Reading the license..."
-            Dim Licenses As List(Of String) = connexion.ReadDataBase("SELECT licenses.id FROM licenses JOIN products ON products.store_id = licenses.store_id WHERE products.name = @name AND products.plugin_id = @plugin AND licenses.product_key = @key AND licenses.email = @email", "id", SqlError,
+            Dim Licenses As List(Of String) = connexion.ReadDataBase("SELECT CAST(licenses.id AS CHAR) AS id FROM licenses JOIN products ON products.store_id = licenses.store_id WHERE products.name = @name AND products.plugin_id = @plugin AND licenses.product_key = @key AND licenses.email = @email", "id", SqlError,
                 Parameters:=New Dictionary(Of String, Object) From {{"@name", ProductCommercialName}, {"@plugin", PluginId.ToString()}, {"@key", ProductKey}, {"@email", ActivationEmail}})
 
             If Not String.IsNullOrEmpty(SqlError) Then
@@ -83,7 +83,7 @@ Public Module SelteRen_License
     ''' The store id of the product, or -1 when the server does not list it (response then says why).
     ''' </summary>
     Public Function GetProductStoreID(connexion As SelteRen_SqlConnexion, ProductCommercialName As String, PluginId As Guid, ByRef response As String) As Integer
-        Dim StoreIDs As List(Of String) = connexion.ReadDataBase("SELECT store_id FROM products WHERE name = @name AND plugin_id = @plugin", "store_id", response,
+        Dim StoreIDs As List(Of String) = connexion.ReadDataBase("SELECT CAST(store_id AS CHAR) AS store_id FROM products WHERE name = @name AND plugin_id = @plugin", "store_id", response,
             Parameters:=New Dictionary(Of String, Object) From {{"@name", ProductCommercialName}, {"@plugin", PluginId.ToString()}})
         If StoreIDs.Count = 0 Then
             response += vbCrLf & ProductCommercialName & " is not listed on the license server."
