@@ -11,14 +11,14 @@ Module Harness
         Return PlugIn.GetCommands().OfType(Of T)().Single()
     End Function
 
-    ''' <summary>Runs the command, with typed lines on the command line, and returns what it printed.</summary>
-    Public Function Run(cmd As Rhino.Commands.Command, doc As RhinoDoc, ByRef result As Rhino.Commands.Result, Optional mode As Rhino.Commands.RunMode = Rhino.Commands.RunMode.Scripted, Optional typed As String = "") As String
+    ''' <summary>What the action printed on the command line, given the typed lines as its input.</summary>
+    Public Function Capture(action As Action, Optional typed As String = "") As String
         Dim output As New StringWriter()
         Dim oldOut = Console.Out, oldIn = Console.In
         Console.SetOut(output)
         Console.SetIn(New StringReader(typed))
         Try
-            result = cmd.Run(doc, mode)
+            action()
         Finally
             Console.SetOut(oldOut)
             Console.SetIn(oldIn)
@@ -26,17 +26,11 @@ Module Harness
         Return output.ToString()
     End Function
 
-    ''' <summary>Runs a command by name as the host does, and returns what it printed.</summary>
-    Public Function Run(doc As RhinoDoc, name As String) As String
-        Dim output As New StringWriter()
-        Dim oldOut = Console.Out
-        Console.SetOut(output)
-        Try
-            Rhino.PlugIns.PlugInHost.RunCommand(name, doc, Rhino.Commands.RunMode.Scripted)
-        Finally
-            Console.SetOut(oldOut)
-        End Try
-        Return output.ToString()
+    Public Function Run(cmd As Rhino.Commands.Command, doc As RhinoDoc, ByRef result As Rhino.Commands.Result, Optional mode As Rhino.Commands.RunMode = Rhino.Commands.RunMode.Scripted, Optional typed As String = "") As String
+        Dim ran As Rhino.Commands.Result
+        Dim printed = Capture(Sub() ran = cmd.Run(doc, mode), typed)
+        result = ran
+        Return printed
     End Function
 
     Public Function Add(doc As RhinoDoc, geometry As GeometryBase, ParamArray userText As String()) As RhinoObject

@@ -7,16 +7,16 @@ Public Class LicenseTests
     Private Function Load(key As String, email As String, ByRef message As String) As String
         Settings.ProductKey = key
         Settings.ActivationEmail = email
-        Dim output As New IO.StringWriter()
-        Console.SetOut(output)
+        Dim code As Rhino.PlugIns.LoadReturnCode, loadMessage As String = ""
         Try
-            Assert.Equal(Rhino.PlugIns.LoadReturnCode.ErrorNoDialog, PlugIn.Load(message))
+            Dim printed = Capture(Sub() code = PlugIn.Load(loadMessage))
+            Assert.Equal(Rhino.PlugIns.LoadReturnCode.ErrorNoDialog, code)
+            message = loadMessage
+            Return printed
         Finally
-            Console.SetOut(New IO.StreamWriter(Console.OpenStandardOutput()) With {.AutoFlush = True})
             Settings.ProductKey = ""
             Settings.ActivationEmail = ""
         End Try
-        Return output.ToString()
     End Function
 
     <Fact>
@@ -26,7 +26,7 @@ Public Class LicenseTests
         Assert.Contains("No license of Attribute Analysis 2.x matches the product key ABCDEF-ABCDEF-ABCDEF-ABCDEF", message)
         Assert.DoesNotContain("Checking updates", printed)
         Assert.Null(Rhino.ApplicationSettings.CommandAliasList.GetMacro("TK_AttributeAnalysis"))
-        Assert.Equal("Unknown command: AttributeAnalysis" & vbLf, Run(New RhinoDoc(), "AttributeAnalysis"))
+        Assert.Equal("Unknown command: AttributeAnalysis" & vbLf, Capture(Sub() Rhino.PlugIns.PlugInHost.RunCommand("AttributeAnalysis", New RhinoDoc(), RunMode.Scripted)))
     End Sub
 
     <Fact>
