@@ -67,8 +67,7 @@ Public Module SelteRen_License
     ''' </summary>
     Public Function LookForUpdates(connexion As SelteRen_SqlConnexion, ProductCommercialName As String, PluginId As Guid) As String
         Dim SqlError As String = ""
-        Dim Versions As List(Of String) = connexion.ReadDataBase("SELECT latest_version FROM products WHERE name = @name AND plugin_id = @plugin", "latest_version", SqlError,
-            Parameters:=New Dictionary(Of String, Object) From {{"@name", ProductCommercialName}, {"@plugin", PluginId.ToString()}})
+        Dim Versions As List(Of String) = ReadProduct(connexion, "latest_version", ProductCommercialName, PluginId, SqlError)
         If Not String.IsNullOrEmpty(SqlError) Then Return "Update check failed:" & SqlError
         If Versions.Count = 0 Then Return "Update check failed: " & ProductCommercialName & " is not listed on the server."
 
@@ -83,13 +82,20 @@ Public Module SelteRen_License
     ''' The store id of the product, or -1 when the server does not list it (response then says why).
     ''' </summary>
     Public Function GetProductStoreID(connexion As SelteRen_SqlConnexion, ProductCommercialName As String, PluginId As Guid, ByRef response As String) As Integer
-        Dim StoreIDs As List(Of String) = connexion.ReadDataBase("SELECT CAST(store_id AS CHAR) AS store_id FROM products WHERE name = @name AND plugin_id = @plugin", "store_id", response,
-            Parameters:=New Dictionary(Of String, Object) From {{"@name", ProductCommercialName}, {"@plugin", PluginId.ToString()}})
+        Dim StoreIDs As List(Of String) = ReadProduct(connexion, "store_id", ProductCommercialName, PluginId, response)
         If StoreIDs.Count = 0 Then
             response += vbCrLf & ProductCommercialName & " is not listed on the license server."
             Return -1
         End If
         Return CInt(StoreIDs(0))
+    End Function
+
+    ''' <summary>
+    ''' One column of the product's row on the server, as text.
+    ''' </summary>
+    Private Function ReadProduct(connexion As SelteRen_SqlConnexion, Column As String, ProductCommercialName As String, PluginId As Guid, ByRef ErrorMessage As String) As List(Of String)
+        Return connexion.ReadDataBase("SELECT CAST(" & Column & " AS CHAR) AS " & Column & " FROM products WHERE name = @name AND plugin_id = @plugin", Column, ErrorMessage,
+            Parameters:=New Dictionary(Of String, Object) From {{"@name", ProductCommercialName}, {"@plugin", PluginId.ToString()}})
     End Function
 
     ''' <summary>
