@@ -84,9 +84,9 @@ Public Class AttributeAnalysisCommandTests
             Dim printed = Run(Command(Of AttributeAnalysisCommand)(), doc, Nothing)
             Dim colors = New Dictionary(Of Guid, Color)(doc.Views.DrawnColors)
             OpenForm(Of ListKeysForm_RhinoCommon)().Close()
-            Assert.Equal(New Rhino.Display.ColorHSL(0.1, 1, 0.5).ToArgbColor(), colors(objects.First().Id))
+            Assert.Equal(New Rhino.Display.ColorHSL(If(values.Length = 3, 0.4, 1 / 3), 1, 0.5).ToArgbColor(), colors(objects.First().Id))
             If values.Length = 3 Then
-                Assert.Equal(New Rhino.Display.ColorHSL(0.9, 1, 0.5).ToArgbColor(), colors(objects.Last().Id))
+                Assert.Equal(New Rhino.Display.ColorHSL(0.8, 1, 0.5).ToArgbColor(), colors(objects.Last().Id))
                 Assert.Contains("B / Qty:1 (33.3%)", printed)
             End If
         Next

@@ -38,6 +38,24 @@ Public Class SelteRenPartsTests
     End Sub
 
     <Fact>
+    Public Sub AFailedCallGivesItsConnectionBack()
+        Dim onePooled As New SelteRen_SqlConnexion("SelteRen_License", "license-db.example", "YOUR_DB_USER", "YOUR_DB_PASSWORD")
+        onePooled.ConnexionSql &= ";Max Pool Size=1;Connection Timeout=3"
+        Dim sqlError As String = ""
+        Dim failures As New List(Of Action) From {
+            Sub() onePooled.ReadDataBase("SELECT NULL AS v", "v", sqlError),
+            Sub() onePooled.ReadDataBaseBool("SELECT NULL AS v", "v", sqlError),
+            Sub() onePooled.ReadDataBaseDate("SELECT NULL AS v", "v", sqlError),
+            Sub() onePooled.WriteDataBase("INSERT INTO products VALUES (NULL, NULL, NULL, NULL)", True)}
+        For Each failure In failures
+            failure()
+            sqlError = ""
+            Assert.Equal({"1"}, onePooled.ReadDataBase("SELECT '1' AS v", "v", sqlError))
+            Assert.Equal("", sqlError)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub TheGalleryWritesOneBoxAPictureInTheChosenMode()
         Dim captions As New List(Of String) From {"First"}
         Dim html = SelteRenHtml.GetHtmlGalleryFromPicturePaths(New List(Of String) From {"a.jpg", "b.jpg"}, captions, True, SelteRenHtml.HtmlGalleryOption.TwoColumns)

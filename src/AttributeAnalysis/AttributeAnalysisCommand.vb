@@ -103,6 +103,7 @@ Public Class AttributeAnalysisCommand
         If AttributeListForm.ValidResult = False Then
             RhinoApp.WriteLine("No Attribute Selected")
             ' Cancelling the picker ends here, with no conduit or legend created.
+            AttributeListForm.Dispose()
             Return Rhino.Commands.Result.Failure
         Else
             ' Analysis is about the chosen Attribute
@@ -164,12 +165,10 @@ Public Class AttributeAnalysisCommand
             FormProgress.Close()
             FormProgress.Dispose()
             ' Red and the selection colour are passed as colours the generated hues must avoid.
-            RhinoFunctions.CreateUniqueColors(MyStatList.Count, New System.Collections.Generic.List(Of Color)(New System.Drawing.Color() {UndefinedDisplayColor, Rhino.ApplicationSettings.AppearanceSettings.SelectedObjectColor})) 'list for color that cannot be used in the hue list.
+            Dim UniqueColors As List(Of Color) = RhinoFunctions.CreateUniqueColors(MyStatList.Count, New System.Collections.Generic.List(Of Color)(New System.Drawing.Color() {UndefinedDisplayColor, Rhino.ApplicationSettings.AppearanceSettings.SelectedObjectColor})) 'list for color that cannot be used in the hue list.
             For IndexColor = 0 To MyStatList.Count - 1
-                ' Hue comes from the entry's index, at full saturation and mid luminance.
-                Dim MyHue As Rhino.Display.ColorHSL = New Rhino.Display.ColorHSL(SelteRen_DotNetFunctions.MapValue(0, (MyStatList.Count - 1), 0.1, 0.9, IndexColor), 1, 0.5)
                 If MyStatList(IndexColor).Value <> "Undefined" Then
-                    MyStatList(IndexColor).DisplayColor = MyHue.ToArgbColor()
+                    MyStatList(IndexColor).DisplayColor = UniqueColors(IndexColor)
                 End If
             Next
 
@@ -192,6 +191,7 @@ Public Class AttributeAnalysisCommand
             ListKey.DisplayconduitRef = Preview 'Keep a reference to the class in the settings because we can try to redraw it after.
             ListKey.Show()
             ListKey.BringToFront()
+            AttributeListForm.Dispose()
 
             Return Rhino.Commands.Result.Success
         End If

@@ -31,15 +31,15 @@ Module RhinoFunctions
     End Function
 
     ''' <summary>
-    ''' Count distinct colours of evenly spread hues, skipping any colour that is in ColorsToAvoid.
+    ''' Count distinct colours of evenly spread hues, skipping the hue nearest to each colour of ColorsToAvoid.
     ''' </summary>
     Public Function CreateUniqueColors(Count As Integer, ColorsToAvoid As List(Of Color)) As List(Of Color)
         Dim UniqueColors As New List(Of Color)
         Dim Slots As Integer = Count + ColorsToAvoid.Count
+        Dim AvoidedSlots As List(Of Integer) = ColorsToAvoid.Select(Function(c) CInt(Math.Round(c.GetHue() / 360 * Slots)) Mod Slots).ToList()
         For i As Integer = 0 To Slots - 1
             If UniqueColors.Count = Count Then Exit For
-            Dim NewColor As Color = New Rhino.Display.ColorHSL(i / Slots, 1, 0.5).ToArgbColor()
-            If Not ColorsToAvoid.Exists(Function(c) c.ToArgb() = NewColor.ToArgb()) Then UniqueColors.Add(NewColor)
+            If Not AvoidedSlots.Contains(i) Then UniqueColors.Add(New Rhino.Display.ColorHSL(i / Slots, 1, 0.5).ToArgbColor())
         Next
         Return UniqueColors
     End Function

@@ -63,23 +63,24 @@ Public Class SelteRen_SqlConnexion
         Dim listResult As List(Of String) = New List(Of String)()
 
         Try
-            Dim connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
-            Dim command As MySqlCommand = New MySqlCommand(query, connexion)
-            ' CommandTimeout is in seconds, so the default of 3000 allows 50 minutes per query.
-            ' The other methods keep the provider default, and the connection string's 20-second
-            ' limit applies only to opening.
-            command.CommandTimeout = SqlTimeout
-            AddParameters(command, Parameters)
-            connexion.Open()
-            Dim reader As MySqlDataReader = command.ExecuteReader()
+            Using connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
+                Dim command As MySqlCommand = New MySqlCommand(query, connexion)
+                ' CommandTimeout is in seconds, so the default of 3000 allows 50 minutes per query.
+                ' The other methods keep the provider default, and the connection string's 20-second
+                ' limit applies only to opening.
+                command.CommandTimeout = SqlTimeout
+                AddParameters(command, Parameters)
+                connexion.Open()
+                Dim reader As MySqlDataReader = command.ExecuteReader()
 
-            While reader.Read()
-                ' A NULL in the column throws and stops reading at that row.
-                listResult.Add(reader.GetString(ColumnName))
-            End While
+                While reader.Read()
+                    ' A NULL in the column throws and stops reading at that row.
+                    listResult.Add(reader.GetString(ColumnName))
+                End While
 
-            reader.Close()
-            connexion.Close()
+                reader.Close()
+                connexion.Close()
+            End Using
         Catch e As Exception
             ErrorMessage += vbCrLf & "Error with SQL function ReadDatabase(): " & e.Message & Me.MessageFirewallWhiteList
         End Try
@@ -99,17 +100,18 @@ Public Class SelteRen_SqlConnexion
         Dim listResult As List(Of Boolean) = New List(Of Boolean)()
 
         Try
-            Dim connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
-            Dim command As MySqlCommand = New MySqlCommand(query, connexion)
-            connexion.Open()
-            Dim reader As MySqlDataReader = command.ExecuteReader()
+            Using connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
+                Dim command As MySqlCommand = New MySqlCommand(query, connexion)
+                connexion.Open()
+                Dim reader As MySqlDataReader = command.ExecuteReader()
 
-            While reader.Read()
-                listResult.Add(reader.GetBoolean(ColumnName))
-            End While
+                While reader.Read()
+                    listResult.Add(reader.GetBoolean(ColumnName))
+                End While
 
-            reader.Close()
-            connexion.Close()
+                reader.Close()
+                connexion.Close()
+            End Using
         Catch e As Exception
             ErrorMessage += vbCrLf & "Error with SQL function ReadDatabaseBool(): " & e.Message & Me.MessageFirewallWhiteList
         End Try
@@ -125,17 +127,18 @@ Public Class SelteRen_SqlConnexion
         Dim listResult As List(Of DateTime) = New List(Of DateTime)()
 
         Try
-            Dim connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
-            Dim command As MySqlCommand = New MySqlCommand(query, connexion)
-            connexion.Open()
-            Dim reader As MySqlDataReader = command.ExecuteReader()
+            Using connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
+                Dim command As MySqlCommand = New MySqlCommand(query, connexion)
+                connexion.Open()
+                Dim reader As MySqlDataReader = command.ExecuteReader()
 
-            While reader.Read()
-                listResult.Add(reader.GetDateTime(ColumnName))
-            End While
+                While reader.Read()
+                    listResult.Add(reader.GetDateTime(ColumnName))
+                End While
 
-            reader.Close()
-            connexion.Close()
+                reader.Close()
+                connexion.Close()
+            End Using
         Catch e As Exception
             ErrorMessage += vbCrLf & "Error with SQL function ReadDatabaseDate(): " & e.Message & Me.MessageFirewallWhiteList
         End Try
@@ -148,18 +151,19 @@ Public Class SelteRen_SqlConnexion
     ''' </summary>
     Public Function WriteDataBase(query As String, Silent As Boolean, Optional Parameters As Dictionary(Of String, Object) = Nothing) As Integer
         Try
-            Dim connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
-            Dim command As MySqlCommand = New MySqlCommand(query, connexion)
-            AddParameters(command, Parameters)
-            connexion.Open()
-            ' Returns the number of affected rows.
-            Dim result As Integer = command.ExecuteNonQuery()
-            connexion.Close()
-            Return result
+            Using connexion As MySqlConnection = New MySqlConnection(_ConnexionSql)
+                Dim command As MySqlCommand = New MySqlCommand(query, connexion)
+                AddParameters(command, Parameters)
+                connexion.Open()
+                ' Returns the number of affected rows.
+                Dim result As Integer = command.ExecuteNonQuery()
+                connexion.Close()
+                Return result
+            End Using
         Catch e As Exception
             If (Not Silent) Then
                 ' The firewall hint goes in the title, and the message body is the exception text.
-                MsgBox(e.Message, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.MsgBoxSetForeground, "Error with SQL function WriteDataBase()" & Me.MessageFirewallWhiteList)
+                MsgBox(e.Message, MsgBoxStyle.Critical Or MsgBoxStyle.MsgBoxSetForeground, "Error with SQL function WriteDataBase()" & Me.MessageFirewallWhiteList)
             End If
         End Try
 
