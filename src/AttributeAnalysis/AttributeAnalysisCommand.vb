@@ -128,17 +128,17 @@ Public Class AttributeAnalysisCommand
                         Dim MyNewEntry As New AttributeValueStat(QtyObj)
                         ' Objects without the chosen key are grouped under "Undefined", which must
                         ' match the missing value handed to the conduit.
-                        Dim gcodeNamecheck As String = RhinoFunctions.GetUserString(obj, AttributeListForm.SelectedItem, Nothing) ' Get the name or the defined key in the header
+                        Dim AttributeValue As String = RhinoFunctions.GetUserString(obj, AttributeListForm.SelectedItem, Nothing) ' The object's value of the chosen attribute
 
-                        If (gcodeNamecheck Is Nothing) Then
-                            gcodeNamecheck = "Undefined"
+                        If (AttributeValue Is Nothing) Then
+                            AttributeValue = "Undefined"
                         End If
 
                         ListEntryExist = False
                         ' Values match exactly; on a hit the count grows and the entry built above
                         ' is dropped.
                         For Each MyExistingEntry As AttributeValueStat In MyStatList
-                            If MyExistingEntry.Value = gcodeNamecheck Then
+                            If MyExistingEntry.Value = AttributeValue Then
                                 ListEntryExist = True
                                 MyExistingEntry.Quantity += 1 'Add 1 to the counter for this value
                                 Exit For 'We have the element, we change and exit the loop
@@ -146,10 +146,10 @@ Public Class AttributeAnalysisCommand
                         Next
 
                         If ListEntryExist = False Then
-                            MyNewEntry.Value = gcodeNamecheck
+                            MyNewEntry.Value = AttributeValue
                             MyNewEntry.Quantity = 1
                             ' Undefined gets red here, and the hue loop below leaves it red.
-                            If gcodeNamecheck = "Undefined" Then
+                            If AttributeValue = "Undefined" Then
                                 MyNewEntry.DisplayColor = UndefinedDisplayColor
                             End If
 
@@ -247,9 +247,9 @@ Public Class AttributeAnalysisCommand
             Dim ActivePipelineObjectColor As Color
             ' An object hidden during the analysis, or edited afterwards, can carry a value not in
             ' the list and falls to DarkGray.
-            Dim MatchingAtrributeValue = AttrValuesList.Find(Function(x) x.Value = ObjectAttrvalue)
-            If MatchingAtrributeValue IsNot Nothing Then
-                ActivePipelineObjectColor = MatchingAtrributeValue.DisplayColor
+            Dim MatchingAttributeValue = AttrValuesList.Find(Function(x) x.Value = ObjectAttrvalue)
+            If MatchingAttributeValue IsNot Nothing Then
+                ActivePipelineObjectColor = MatchingAttributeValue.DisplayColor
             Else 'We should not have a missing attribute here anymore but if the value is not on the list for some reson
                 ActivePipelineObjectColor = System.Drawing.Color.DarkGray
             End If
@@ -261,7 +261,7 @@ Public Class AttributeAnalysisCommand
                 ' instance is selected.
                 If (e.RhinoObject.IsInstanceDefinitionGeometry) Then
                     If Me.InstObjParentsList.ContainsKey(e.RhinoObject.Id) Then
-                        If DirectCast(Me.InstObjParentsList.Item(e.RhinoObject.Id), RhinoObject).IsSelected(True) Then
+                        If Me.InstObjParentsList.Item(e.RhinoObject.Id).IsSelected(True) Then
                             ActivePipelineObjectColor = Rhino.ApplicationSettings.AppearanceSettings.SelectedObjectColor
                         End If
                     End If
@@ -284,10 +284,8 @@ Public Class AttributeAnalysisCommand
                 e.DrawObject = False
                 e.Display.DrawMeshWires(TryCast(e.RhinoObject.Geometry, Rhino.Geometry.Mesh), ActivePipelineObjectColor)
             ElseIf (e.RhinoObject.Geometry.HasBrepForm) Then 'it is ok to convert it.
-                Dim draw_mesh As Brep
-                draw_mesh = Rhino.Geometry.Brep.TryConvertBrep(e.RhinoObject.Geometry)
                 e.DrawObject = False ' We can bypass the procedure that it is suppose to draw.
-                e.Display.DrawBrepWires(draw_mesh, ActivePipelineObjectColor)
+                e.Display.DrawBrepWires(Rhino.Geometry.Brep.TryConvertBrep(e.RhinoObject.Geometry), ActivePipelineObjectColor)
 
 
             End If
