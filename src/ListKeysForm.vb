@@ -1,6 +1,6 @@
 Public Partial Class ListKeysForm
 
-#Region "netune help button"
+#Region "Help button"
     Public Sub ShowHelp() Handles Me.HelpButtonClicked
         System.Diagnostics.Process.Start("https://wiki.vendor.example/doku.php?id=start:plugins:attributeanalysis:attributeanalysis-usermanual")
     End Sub

@@ -78,7 +78,6 @@ Public Class ListKeysForm_RhinoCommon
 
     Private Sub DataGridViewKeys_SelectionChanged(sender As Object, e As EventArgs) Handles DataGridViewKeys.SelectionChanged
         Dim ValueSelected As Boolean = False
-        Dim Count As Integer
         ' Only Value cells may stay selected. If none remain, the model selection is cleared.
         For Each Cell As DataGridViewCell In DataGridViewKeys.SelectedCells
             If Cell.ColumnIndex = 3 Then
@@ -92,13 +91,11 @@ Public Class ListKeysForm_RhinoCommon
             Return
         End If
         Doc.Objects.UnselectAll(False)
-        Count = 0
         ' Each selected value adds its objects, so several rows select the union.
         For Each Cell As DataGridViewCell In DataGridViewKeys.SelectedCells
             For Each Obj As Rhino.DocObjects.RhinoObject In Doc.Objects.GetObjectList(Rhino.DocObjects.ObjectType.AnyObject)
                 If Obj.Attributes.GetUserString(SelectedAttrName) = Cell.Value.ToString() Then
                     Obj.Select(True, True)
-                    Count += 1
                 End If
             Next
         Next
