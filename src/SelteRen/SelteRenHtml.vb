@@ -188,7 +188,7 @@ Module SelteRenHtml
         End Select
 
         'Main HTML Text
-        HtmlGallery += "<div id=""" + "mainwrapper" + """>" + Chr(13) + Chr(10)
+        HtmlGallery += "<div id=""mainwrapper"">" + Chr(13) + Chr(10)
         For i As Integer = 0 To pictures.Count - 1
             ' A fresh GUID in "N" form (32 hex digits, no hyphens) keeps box and image ids unique,
             ' even across galleries.
@@ -234,9 +234,7 @@ Module SelteRenHtml
         ms.Write(data, 0, data.Length)
         ' The stream is not disposed because GDI+ needs it open for as long as the returned Image
         ' is used.
-        Dim image As Drawing.Image = Drawing.Image.FromStream(ms, True)
-
-        Return image
+        Return Drawing.Image.FromStream(ms, True)
     End Function
 
     ''' <summary>
